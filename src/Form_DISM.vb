@@ -140,7 +140,7 @@ Public Class Form_DISM
         System.Text.Encoding.RegisterProvider(System.Text.CodePagesEncodingProvider.Instance)
         ' Scaling is turned off and minimum and maximum are set to the same size, so the window
         ' and bar keep these pixel sizes whatever the designer sizes and the system DPI are.
-        AutoScaleMode = Windows.Forms.AutoScaleMode.None
+        AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Size = New Size(521, 86)
         MaximumSize = Me.Size
         MinimumSize = Me.Size
@@ -170,7 +170,7 @@ Public Class Form_DISM
         Dim screenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
         Dim screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
-        Me.StartPosition = Windows.Forms.FormStartPosition.Manual
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Dim resolution As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' The window is centred on the full bounds of the primary screen, not on its working area.
         Me.SetBounds((screenWidth / 2) - (Me.Width / 2), (screenHeight / 2) - (Me.Height / 2), Me.Width, Me.Height)

@@ -7,7 +7,7 @@ Public Class Form_StartingMessage
     End Sub
 
     Private Sub Form_StartingMessage_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        AutoScaleMode = Windows.Forms.AutoScaleMode.None
+        AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Size = New Size(364, 106)
         ' Equal minimum and maximum sizes lock the form at 364x106.
         MaximumSize = Size
