@@ -6,19 +6,21 @@ Imports System.Security.Cryptography
 ''' </summary>
 Module Module_PublicFunctions
     ''' <summary>
-    ''' Returns the first value of one WMI property, or "" when WMI gives none or fails, because
-    ''' these run in PublicVariables' type initializer and a throw there stops the whole program.
+    ''' Returns the first value of one WMI property, or "None" when WMI gives none or fails (the
+    ''' splash removes the motherboard serial number from the licence values with Replace, which
+    ''' refuses an empty text; "None" is what Wine's WMI reports for a missing serial number). A
+    ''' throw here would stop the whole program: these run in PublicVariables' type initializer.
     ''' The query runs on a thread of its own in the multithreaded apartment: made from the
     ''' window's thread, a failed query (Wine has no .NET Framework, whose native part
     ''' System.Management needs) leaves the program hanging.
     ''' </summary>
     Private Function WmiValue(wmiClass As String, wmiProperty As String) As String
-        Dim value As String = ""
+        Dim value As String = "None"
         Dim worker As New Threading.Thread(Sub()
                                                Try
                                                    Using searcher As New ManagementObjectSearcher(New SelectQuery(wmiClass, Nothing, New String() {wmiProperty}))
                                                        For Each item As ManagementBaseObject In searcher.Get()
-                                                           If item(wmiProperty) IsNot Nothing Then value = item(wmiProperty).ToString().Trim()
+                                                           If item(wmiProperty) IsNot Nothing AndAlso item(wmiProperty).ToString().Trim() <> "" Then value = item(wmiProperty).ToString().Trim()
                                                            Exit For
                                                        Next
                                                    End Using
