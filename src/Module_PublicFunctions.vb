@@ -20,7 +20,8 @@ Module Module_PublicFunctions
                                                Try
                                                    Using searcher As New ManagementObjectSearcher(New SelectQuery(wmiClass, Nothing, New String() {wmiProperty}))
                                                        For Each item As ManagementBaseObject In searcher.Get()
-                                                           If item(wmiProperty) IsNot Nothing AndAlso item(wmiProperty).ToString().Trim() <> "" Then value = item(wmiProperty).ToString().Trim()
+                                                           Dim found As String = If(item(wmiProperty)?.ToString().Trim(), "")
+                                                           If found <> "" Then value = found
                                                            Exit For
                                                        Next
                                                    End Using
