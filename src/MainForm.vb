@@ -53,7 +53,7 @@ Public Class MainForm
         varTimeEnd = Date.Now
         RichTextBox1.AppendText(Environment.NewLine & varMulti(30, varLanguageNumber) & Format(varTimeStart, "yyyy-MM-dd HH:mm:ss") & Environment.NewLine &
             varMulti(31, varLanguageNumber) & Format(varTimeEnd, "yyyy-MM-dd HH:mm:ss") & Environment.NewLine &
-            varMulti(32, varLanguageNumber) & (varTimeEnd - varTimeStart).ToString("hh\:mm\:ss") & Environment.NewLine)
+            varMulti(32, varLanguageNumber) & (CDate(varTimeEnd) - CDate(varTimeStart)).ToString("hh\:mm\:ss") & Environment.NewLine)
         RichTextBox1.ScrollToCaret()
         MsgBox(varMulti(33, varLanguageNumber), MsgBoxStyle.Information, varMulti(46, varLanguageNumber))
     End Sub

@@ -650,12 +650,12 @@ Module PublicVariables
         varMulti(66, 5) = "DISM wurde bereits ausgeführt und ein Neustart des PCs ist erforderlich; Sie können DISM nicht ohne vorherigen Neustart ein zweites Mal ausführen."
 
         'SFC 2 semi-reboot error message
-        varMulti(67, 0) = "SFC has already been executed and it is necessary to reboot the PC, you cannot run DISM a second time without rebooting."
-        varMulti(67, 1) = "SFC ya se ejecutó y es necesario reiniciar la PC, no puede ejecutar DISM una segunda vez sin haber reiniciado."
-        varMulti(67, 2) = "SFC è già stato eseguito ed è necessario riavviare il PC, non è possibile eseguire DISM una seconda volta senza aver riavviato."
-        varMulti(67, 3) = "O SFC já foi executado e é necessário reiniciar o PC, não é possível executar o DISM uma segunda vez sem reiniciar."
-        varMulti(67, 4) = "SFC a déjà été exécuté et il est nécessaire de redémarrer le PC, vous ne pouvez pas exécuter DISM une seconde fois sans redémarrer."
-        varMulti(67, 5) = "SFC wurde bereits ausgeführt und ein Neustart des PCs ist erforderlich; Sie können DISM nicht ohne vorherigen Neustart ein zweites Mal ausführen."
+        varMulti(67, 0) = "SFC has already been executed and it is necessary to reboot the PC, you cannot run SFC a second time without rebooting."
+        varMulti(67, 1) = "SFC ya se ejecutó y es necesario reiniciar la PC, no puede ejecutar SFC una segunda vez sin haber reiniciado."
+        varMulti(67, 2) = "SFC è già stato eseguito ed è necessario riavviare il PC, non è possibile eseguire SFC una seconda volta senza aver riavviato."
+        varMulti(67, 3) = "O SFC já foi executado e é necessário reiniciar o PC, não é possível executar o SFC uma segunda vez sem reiniciar."
+        varMulti(67, 4) = "SFC a déjà été exécuté et il est nécessaire de redémarrer le PC, vous ne pouvez pas exécuter SFC une seconde fois sans redémarrer."
+        varMulti(67, 5) = "SFC wurde bereits ausgeführt und ein Neustart des PCs ist erforderlich; Sie können SFC nicht ohne vorherigen Neustart ein zweites Mal ausführen."
 
         'New version available:
         varMulti(68, 0) = "New version available:"

@@ -10,7 +10,8 @@ set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
 exe=$(realpath "$1"); shift
 export WINEPREFIX="$root/.wine" WINEARCH=win64 WINEDEBUG=-all
-export WINEDLLOVERRIDES="winedbg.exe=d"
+# Wine has its own dism and wmic, which it would load instead of the stand-ins copied below.
+export WINEDLLOVERRIDES="winedbg.exe=d;dism.exe,wmic.exe=n"
 
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
@@ -40,6 +41,9 @@ if [ ! -f "$tools/wintools.exe" ]; then
   dotnet publish "$root/stubs/WinTools" -c Release -o "$tools" >/dev/null
 fi
 sys32="$WINEPREFIX/drive_c/windows/system32"
+# Folders that Windows has and Wine's prefix lacks, which Windows Update's reset and the
+# temp-data task empty.
+mkdir -p "$WINEPREFIX/drive_c/windows/"{SoftwareDistribution/Download,prefetch} "$sys32/catroot2"
 cp -r "$tools"/. "$sys32"/
 for tool in sfc dism powercfg chkntfs gpupdate wmic; do cp "$tools/wintools.exe" "$sys32/$tool.exe"; done
 
