@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' The Start button's rules: the chain of several tasks, a second Start, and the refusals.
 ''' </summary>
 Public Class StartTests
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub SeveralTasksRunInHandOnOrderAndStartWorksAgain()
         Using program As New Driver()
             Dim seen As New List(Of Integer)
@@ -55,7 +55,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub DismAndSfcAreRefusedASecondTimeInOneLaunch()
         Using program As New Driver()
             program.RunTasks(120, Function(m) m.CheckBoxDISM, Function(m) m.CheckBoxSFC)

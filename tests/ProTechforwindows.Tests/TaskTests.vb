@@ -41,7 +41,7 @@ Public Class TaskTests
         Assert.Matches(Stamp & "Hibernation turned off(.|\n)*Enable Hibernation(.|\n)*Hibernation turned on", log)
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub PageFileIsRenewedWhereOneExists()
         IO.File.WriteAllText("C:\pagefile.sys", "")
         Try
@@ -52,13 +52,13 @@ Public Class TaskTests
         End Try
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub PageFileTaskFailsWithoutAPageFile()
         Dim log = RunAlone(Function(m) m.CheckBoxRenewingPageFile, Function(m) m.Label_RPF, "r", "Renewing PageFile", 60)
         Assert.Contains("Pagefile.sys doesn't exist", log)
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub PrintSpoolerIsStoppedEmptiedAndStarted()
         Dim queued As String = Environment.SystemDirectory & "\spool\printers\queued"
         IO.Directory.CreateDirectory(queued)
@@ -68,28 +68,28 @@ Public Class TaskTests
         Assert.False(IO.Directory.Exists(queued))
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub WindowsUpdateIsResetToTheLastStep()
         Dim log = RunAlone(Function(m) m.CheckBoxWinUpdate, Function(m) m.Label_WinUpdate, "a", "Windows Update", 300)
         Assert.Matches("Deleting Software Distribution files(.|\n)*Deleting CatRoot2 files(.|\n)*local system policies", log)
         Assert.Matches(Stamp & "Computer Policy update has completed successfully.", log)
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub DismReachesItsEndFromTheProgressLines()
         Dim log = RunAlone(Function(m) m.CheckBoxDISM, Function(m) m.Label_DISM, "a", "Deployment Image & Servicing Management", 120)
         Assert.Matches(Stamp & "The restore operation completed successfully.", log)
         Assert.Contains("Dism Reach: 100.0%", log)
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub SfcReachesItsEndFromTheProgressLines()
         Dim log = RunAlone(Function(m) m.CheckBoxSFC, Function(m) m.Label_SFC, "a", "System File Checker", 120)
         Assert.Matches(Stamp & "Beginning verification phase of system scan.", log)
         Assert.Contains("SFC Reach: 100%", log)
     End Sub
 
-    <Fact(Skip:="Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)")>
+    <Fact(Skip:=Driver.WineExceptionFault)>
     Public Sub TempDataIsDeleted()
         Dim leftOver As String = IO.Path.Combine(IO.Path.GetTempPath(), "left-over")
         IO.Directory.CreateDirectory(leftOver)
