@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 ''' <summary>
 ''' Finds the processes that hold a file open, through the Windows Restart Manager.
 ''' </summary>

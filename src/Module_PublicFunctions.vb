@@ -1,6 +1,3 @@
-Imports System.Management
-Imports System.Security.Cryptography
-
 ''' <summary>
 ''' Machine values read through WMI, text helpers and the licence checks that the splash uses.
 ''' </summary>

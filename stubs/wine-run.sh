@@ -13,6 +13,14 @@ export WINEPREFIX="$root/.wine" WINEARCH=win64 WINEDEBUG=-all
 # Wine has its own dism and wmic, which it would load instead of the stand-ins copied below.
 export WINEDLLOVERRIDES="winedbg.exe=d;dism.exe,wmic.exe=n"
 
+# Wine 8 leaves a stale frame behind each exception that a .NET program catches; the startup hook
+# of stubs/WineExceptionFrames removes it before the next one (see the comment at its top).
+hook="$root/out/wineframes"
+if [ ! -f "$hook/WineExceptionFrames.dll" ]; then
+  dotnet build "$root/stubs/WineExceptionFrames" -c Release -o "$hook" >/dev/null
+fi
+export DOTNET_STARTUP_HOOKS="Z:${hook//\//\\}\\WineExceptionFrames.dll"
+
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
   Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
@@ -43,7 +51,7 @@ fi
 sys32="$WINEPREFIX/drive_c/windows/system32"
 # Folders that Windows has and Wine's prefix lacks, which Windows Update's reset and the
 # temp-data task empty.
-mkdir -p "$WINEPREFIX/drive_c/windows/"{SoftwareDistribution/Download,prefetch} "$sys32/catroot2"
+mkdir -p "$WINEPREFIX/drive_c/windows/"{SoftwareDistribution/Download,prefetch,temp} "$sys32/catroot2"
 cp -r "$tools"/. "$sys32"/
 for tool in sfc dism powercfg chkntfs gpupdate wmic; do cp "$tools/wintools.exe" "$sys32/$tool.exe"; done
 

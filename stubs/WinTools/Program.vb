@@ -2,8 +2,6 @@
 ' chkntfs, gpupdate and wmic. One program, copied into the Wine prefix's system32 once under each
 ' tool's name, acts by the name it was started under. It changes nothing on the machine: it prints
 ' what the real tool prints for the arguments it was given and exits with the real tool's code.
-Imports System.IO
-Imports System.Text
 
 Module Program
     Private output As Stream = Console.OpenStandardOutput()

@@ -1,6 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Threading
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -13,7 +10,6 @@ Public Class Driver
 
     Private Const WM_COMMAND As Integer = &H111
     Public Const IDOK As Integer = 1, IDYES As Integer = 6, IDNO As Integer = 7
-    Public Const WineExceptionFault As String = "Issue 3, open: under Wine 8 this run crashes or hangs the program when an exception is thrown and caught on the window thread (Wine reaches a frame with no handler)"
 
     Private Delegate Function EnumWindowsProc(hWnd As IntPtr, lParam As IntPtr) As Boolean
     <DllImport("user32.dll")> Private Shared Function EnumThreadWindows(threadId As Integer, callback As EnumWindowsProc, lParam As IntPtr) As Boolean

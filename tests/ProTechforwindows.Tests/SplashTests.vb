@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' The splash screen, as the program's start shows it: the licence label, the version, the
 ''' language and the hand-on to the main window.

@@ -1,10 +1,8 @@
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' The Start button's rules: the chain of several tasks, a second Start, and the refusals.
 ''' </summary>
 Public Class StartTests
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub SeveralTasksRunInHandOnOrderAndStartWorksAgain()
         Using program As New Driver()
             Dim seen As New List(Of Integer)
@@ -55,14 +53,15 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub DismAndSfcAreRefusedASecondTimeInOneLaunch()
         Using program As New Driver()
             program.RunTasks(120, Function(m) m.CheckBoxDISM, Function(m) m.CheckBoxSFC)
             Dim log As String = program.Log()
             program.TickAndStart(Function(m) m.CheckBoxDISM)
             Assert.Equal(program.OnUi(Function(m) varMulti(66, varLanguageNumber)), program.Answer(Driver.IDOK))
-            program.OnUi(Function(m) m.CheckBoxDISM.Checked = False)
+            Dim window As MainForm = program.Main()
+            window.Invoke(Sub() window.CheckBoxDISM.Checked = False)
             program.TickAndStart(Function(m) m.CheckBoxSFC)
             Assert.Equal(program.OnUi(Function(m) varMulti(67, varLanguageNumber)), program.Answer(Driver.IDOK))
             Assert.Equal(log, program.Log())

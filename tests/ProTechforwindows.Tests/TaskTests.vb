@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' Each task ticked alone and started from the main window, as a user does: its commands run to
 ''' the end (Wine's tools or the stand-ins), the log gets its steps and the tools' output, its
@@ -41,7 +39,7 @@ Public Class TaskTests
         Assert.Matches(Stamp & "Hibernation turned off(.|\n)*Enable Hibernation(.|\n)*Hibernation turned on", log)
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub PageFileIsRenewedWhereOneExists()
         IO.File.WriteAllText("C:\pagefile.sys", "")
         Try
@@ -52,13 +50,13 @@ Public Class TaskTests
         End Try
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub PageFileTaskFailsWithoutAPageFile()
         Dim log = RunAlone(Function(m) m.CheckBoxRenewingPageFile, Function(m) m.Label_RPF, "r", "Renewing PageFile", 60)
         Assert.Contains("Pagefile.sys doesn't exist", log)
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub PrintSpoolerIsStoppedEmptiedAndStarted()
         Dim queued As String = Environment.SystemDirectory & "\spool\printers\queued"
         IO.Directory.CreateDirectory(queued)
@@ -68,28 +66,28 @@ Public Class TaskTests
         Assert.False(IO.Directory.Exists(queued))
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub WindowsUpdateIsResetToTheLastStep()
         Dim log = RunAlone(Function(m) m.CheckBoxWinUpdate, Function(m) m.Label_WinUpdate, "a", "Windows Update", 300)
         Assert.Matches("Deleting Software Distribution files(.|\n)*Deleting CatRoot2 files(.|\n)*local system policies", log)
         Assert.Matches(Stamp & "Computer Policy update has completed successfully.", log)
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub DismReachesItsEndFromTheProgressLines()
         Dim log = RunAlone(Function(m) m.CheckBoxDISM, Function(m) m.Label_DISM, "a", "Deployment Image & Servicing Management", 120)
         Assert.Matches(Stamp & "The restore operation completed successfully.", log)
         Assert.Contains("Dism Reach: 100.0%", log)
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub SfcReachesItsEndFromTheProgressLines()
         Dim log = RunAlone(Function(m) m.CheckBoxSFC, Function(m) m.Label_SFC, "a", "System File Checker", 120)
         Assert.Matches(Stamp & "Beginning verification phase of system scan.", log)
         Assert.Contains("SFC Reach: 100%", log)
     End Sub
 
-    <Fact(Skip:=Driver.WineExceptionFault)>
+    <Fact>
     Public Sub TempDataIsDeleted()
         Dim leftOver As String = IO.Path.Combine(IO.Path.GetTempPath(), "left-over")
         IO.Directory.CreateDirectory(leftOver)
