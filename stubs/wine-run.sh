@@ -19,7 +19,6 @@ hook="$root/out/wineframes"
 if [ ! -f "$hook/WineExceptionFrames.dll" ]; then
   dotnet build "$root/stubs/WineExceptionFrames" -c Release -o "$hook" >/dev/null
 fi
-export DOTNET_STARTUP_HOOKS="Z:${hook//\//\\}\\WineExceptionFrames.dll"
 
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
@@ -60,6 +59,7 @@ for tool in sfc dism powercfg chkntfs gpupdate wmic; do cp "$tools/wintools.exe"
 wine rundll32.exe user32.dll,GetDesktopWindow </dev/null >/dev/null 2>&1 || true
 
 cd "$(dirname "$exe")"
+export DOTNET_STARTUP_HOOKS="Z:${hook//\//\\}\\WineExceptionFrames.dll"
 args=""
 [ $# -eq 0 ] || args=$(printf ' %q' "$@")
 script -qec "wine $(printf '%q' "$exe")$args" /dev/null
