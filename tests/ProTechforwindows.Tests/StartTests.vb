@@ -7,16 +7,18 @@ Public Class StartTests
         Using program As New Driver()
             Dim seen As New List(Of Integer)
             Dim running As Boolean = True
-            Dim sampler = Task.Run(Sub()
-                                       While running
-                                           Dim value = program.OnUi(Function(m) m.ToolStripProgressBar.Value)
-                                           If seen.Count = 0 OrElse seen.Last() <> value Then seen.Add(value)
-                                           Threading.Thread.Sleep(200)
-                                       End While
-                                   End Sub)
+            ' A thread of its own, so that the thread pool stays free for the tasks' output readers.
+            Dim sampler As New Thread(Sub()
+                                          While running
+                                              Dim value = program.OnUi(Function(m) m.ToolStripProgressBar.Value)
+                                              If seen.Count = 0 OrElse seen.Last() <> value Then seen.Add(value)
+                                              Thread.Sleep(200)
+                                          End While
+                                      End Sub)
+            sampler.Start()
             program.RunTasks(240, Function(m) m.CheckBoxSFC, Function(m) m.CheckBoxDISM, Function(m) m.CheckBoxHibernationResetFile, Function(m) m.CheckBoxNetworkCacheReset)
             running = False
-            sampler.Wait()
+            sampler.Join()
             Assert.Equal({25, 50, 75, 100}, seen.Where(Function(v) v > 0))
             Dim log As String = program.Log()
             Dim order = {"Network Cache Reset", "Hibernation Reset File", "Deployment Image & Servicing Management", "System File Checker"}.Select(Function(h) log.IndexOf(h)).ToList()
@@ -26,7 +28,8 @@ Public Class StartTests
                 Assert.Equal("a", mark)
             Next
 
-            program.OnUi(Function(m) m.ToolStripProgressBar.Value = 0)
+            Dim window As MainForm = program.Main()
+            window.Invoke(Sub() window.ToolStripProgressBar.Value = 0)
             Assert.Equal(program.OnUi(Function(m) varMulti(33, varLanguageNumber)), program.RunTasks(60, Function(m) m.CheckBoxHibernationResetFile))
             Assert.Equal(100, program.OnUi(Function(m) m.ToolStripProgressBar.Value))
             Assert.Equal(2, program.Log().Split("Hibernation Reset File").Length - 1)
