@@ -77,6 +77,14 @@ Public Class Driver
     End Function
 
     ''' <summary>
+    ''' Runs the action on the window thread.
+    ''' </summary>
+    Public Sub OnUi(act As Action(Of MainForm))
+        Dim window As MainForm = Main()
+        window.Invoke(Sub() act(window))
+    End Sub
+
+    ''' <summary>
     ''' Ticks the given boxes and presses Start, without waiting for what Start does.
     ''' </summary>
     Public Sub TickAndStart(ParamArray boxes() As Func(Of MainForm, CheckBox))

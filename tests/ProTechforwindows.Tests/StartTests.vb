@@ -28,8 +28,7 @@ Public Class StartTests
                 Assert.Equal("a", mark)
             Next
 
-            Dim window As MainForm = program.Main()
-            window.Invoke(Sub() window.ToolStripProgressBar.Value = 0)
+            program.OnUi(Sub(m) m.ToolStripProgressBar.Value = 0)
             Assert.Equal(program.OnUi(Function(m) varMulti(33, varLanguageNumber)), program.RunTasks(60, Function(m) m.CheckBoxHibernationResetFile))
             Assert.Equal(100, program.OnUi(Function(m) m.ToolStripProgressBar.Value))
             Assert.Equal(2, program.Log().Split("Hibernation Reset File").Length - 1)
@@ -63,8 +62,7 @@ Public Class StartTests
             Dim log As String = program.Log()
             program.TickAndStart(Function(m) m.CheckBoxDISM)
             Assert.Equal(program.OnUi(Function(m) varMulti(66, varLanguageNumber)), program.Answer(Driver.IDOK))
-            Dim window As MainForm = program.Main()
-            window.Invoke(Sub() window.CheckBoxDISM.Checked = False)
+            program.OnUi(Sub(m) m.CheckBoxDISM.Checked = False)
             program.TickAndStart(Function(m) m.CheckBoxSFC)
             Assert.Equal(program.OnUi(Function(m) varMulti(67, varLanguageNumber)), program.Answer(Driver.IDOK))
             Assert.Equal(log, program.Log())
