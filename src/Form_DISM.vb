@@ -129,7 +129,8 @@ Public Class Form_DISM
         End Try
 
         AddHandler Process.Exited,
-            Sub()
+            Async Sub()
+                Await Process.WaitForExitAsync() ' the last output lines are read before Close drops them
                 Process.Close()
                 If Process IsNot Nothing Then Process.Dispose()
             End Sub

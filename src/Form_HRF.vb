@@ -86,7 +86,8 @@ Public Class Form_HRF
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & vbCrLf)
         End Try
         ' Manejar la finalización del proceso
-        AddHandler process.Exited, Sub(source, ev)
+        AddHandler process.Exited, Async Sub(source, ev)
+                                       Await process.WaitForExitAsync() ' the last output lines are read before Close drops them
                                        process.Close()
                                        If process IsNot Nothing Then
                                            process.Dispose()

@@ -75,7 +75,8 @@ Public Class Form_NCR
         ' Each step's exit starts the next one, so the six commands run strictly one after
         ' another. After step 7 the counter is back to 0, so this guard ends the chain and a late
         ' exit cannot start another pass.
-        AddHandler proc.Exited, Sub(source, ev)
+        AddHandler proc.Exited, Async Sub(source, ev)
+                                    Await proc.WaitForExitAsync() ' the last output lines are read before Close drops them
                                     proc.Close()
                                     proc.Dispose()
                                     MainForm.RichTextBox1.AppendText(vbCrLf)

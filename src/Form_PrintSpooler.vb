@@ -76,7 +76,8 @@ Public Class Form_PrintSpooler
         End Try
 
         ' Asociar el evento Exited
-        AddHandler proc.Exited, Sub(source As Object, ev As EventArgs)
+        AddHandler proc.Exited, Async Sub(source As Object, ev As EventArgs)
+                                    Await proc.WaitForExitAsync() ' the last output lines are read before Close drops them
                                     proc.Close()
                                     If proc IsNot Nothing Then
                                         proc.Dispose()

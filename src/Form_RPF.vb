@@ -139,8 +139,9 @@ Public Class Form_RPF
 
         ' Each command exit drives the next step, and the chain stops once RenewingPageFileProcess
         ' is set back to 0.
-        AddHandler Process_Name.Exited, Sub(source, ev)
+        AddHandler Process_Name.Exited, Async Sub(source, ev)
                                             With Process_Name
+                                                Await .WaitForExitAsync() ' the last output lines are read before Close drops them
                                                 .Close()
                                                 If Process_Name IsNot Nothing Then Process_Name.Dispose()
                                             End With

@@ -166,7 +166,8 @@ Public Class Form_SFC
 
 
         ' Finaly if the process terminate, we report how it ended
-        AddHandler process.Exited, Sub(source As Object, ev As EventArgs)
+        AddHandler process.Exited, Async Sub(source As Object, ev As EventArgs)
+                                       Await process.WaitForExitAsync() ' the last output lines are read before Close drops them
                                        ' The value stays -1 when ExitCode cannot be read.
                                        Dim exitCode As Integer = -1
                                        Try

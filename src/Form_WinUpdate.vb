@@ -58,7 +58,8 @@ Public Class Form_WinUpdate
         ' Each step runs one command and returns; this handler starts the next step when that
         ' command exits. Steps 1 to 21 advance this way, and step 21 starts no process, so the
         ' chain ends there.
-        AddHandler pSi.Exited, Sub(source As Object, ev As EventArgs)
+        AddHandler pSi.Exited, Async Sub(source As Object, ev As EventArgs)
+                                   Await pSi.WaitForExitAsync() ' the last output lines are read before Close drops them
                                    pSi.Close()
                                    If pSi IsNot Nothing Then pSi.Dispose()
                                    MainForm.RichTextBox1.AppendText(vbCrLf)
