@@ -100,9 +100,9 @@ Public Class Form_OSChkDsk
         End Try
 
         AddHandler p.Exited, Async Sub(source As Object, ev As EventArgs)
+                                 Await p.WaitForExitAsync() ' the last output lines are read before Close drops them
                                  ' Nothing reads p after this point, so closing and disposing it
                                  ' here does not affect the rest of the handler.
-                                 Await p.WaitForExitAsync() ' the last output lines are read before Close drops them
                                  p.Close()
                                  If p IsNot Nothing Then
                                      p.Dispose()
