@@ -38,7 +38,7 @@ Public Class Form_DATOSF
             Dim FilesTree As New TreeNode(folder.Name)
             FilesTree.Tag = folder
 
-            getDirectory(folder.GetDirectories(), FilesTree)
+            getDirectory(folder.GetDirectories("*", ListAll), FilesTree)
         End If
     End Sub
 
@@ -55,7 +55,7 @@ Public Class Form_DATOSF
 
             ' Add the files to the directory node
             nodeToAddTo.Nodes.Add(aNode)
-            Dim subFiles As FileInfo() = subDir.GetFiles()
+            Dim subFiles As FileInfo() = subDir.GetFiles("*", ListAll)
             Dim file As FileInfo
             For Each file In subFiles
 
@@ -65,7 +65,7 @@ Public Class Form_DATOSF
             Me.Text = "Searching subdirectories, please wait ... "
 
             ' Get all sub-directories
-            subSubDirs = subDir.GetDirectories()
+            subSubDirs = subDir.GetDirectories("*", ListAll)
             Dim i As Integer
 
             ' UBound of an empty array is -1, so this loop is skipped when there are no
@@ -155,7 +155,7 @@ Public Class Form_DATOSF
         'Delete all folder and files in Sys_TempDirectory
         populate(SysTempDirectory & "\")
         ' The root is added after its subfolders so each subfolder is tried on its own first and
-        ' the root's recursive delete comes last.
+        ' the root, emptied of its own files, comes last.
         ListBox1.Items.Add(SysTempDirectory & "\")
         Dim i As Integer
         For i = 0 To ListBox1.Items.Count - 1
@@ -168,10 +168,12 @@ Public Class Form_DATOSF
             End Try
 
             ' A folder that cannot be deleted is skipped. Only successful deletes reach the log
-            ' lines, so the main window lists only folders that were actually removed.
+            ' lines, so the main window lists only folders that were actually removed (the root:
+            ' emptied).
             Try
                 ' Eliminar la carpeta
-                Directory.Delete(CStr(ListBox1.Items(i)), True)
+                ' The root, the last entry, is only emptied of its own files, as programs need it.
+                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)
@@ -205,7 +207,8 @@ Public Class Form_DATOSF
 
             Try
                 ' Eliminar la carpeta
-                Directory.Delete(CStr(ListBox1.Items(i)), True)
+                ' The root, the last entry, is only emptied of its own files, as programs need it.
+                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)
@@ -239,7 +242,8 @@ Public Class Form_DATOSF
 
             Try
                 ' Eliminar la carpeta
-                Directory.Delete(CStr(ListBox1.Items(i)), True)
+                ' The root, the last entry, is only emptied of its own files, as programs need it.
+                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)

@@ -34,8 +34,6 @@ Public Class Form_PrintSpooler
                 .SynchronizingObject = Me
        }
         proc.Start()
-        proc.BeginOutputReadLine()
-        proc.BeginErrorReadLine()
 
         ' Asociar el manejo de datos de salida estándar
         Try
@@ -75,6 +73,10 @@ Public Class Form_PrintSpooler
         Finally
         End Try
 
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        proc.BeginOutputReadLine()
+        proc.BeginErrorReadLine()
+
         ' Asociar el evento Exited
         AddHandler proc.Exited, Async Sub(source As Object, ev As EventArgs)
                                     Await proc.WaitForExitAsync() ' the last output lines are read before Close drops them
@@ -103,7 +105,7 @@ Public Class Form_PrintSpooler
         If dir.Exists Then
             node = New TreeNode(dir.Name)
             node.Tag = dir
-            getDirectory(dir.GetDirectories(), node)
+            getDirectory(dir.GetDirectories("*", ListAll), node)
         End If
     End Sub
 
@@ -112,14 +114,14 @@ Public Class Form_PrintSpooler
             ListBox1.Items.Add(subDir.FullName)
             Dim aNode As New TreeNode(subDir.Name, 0, 0)
             nodeToAddTo.Nodes.Add(aNode)
-            Dim files As FileInfo() = subDir.GetFiles()
+            Dim files As FileInfo() = subDir.GetFiles("*", ListAll)
 
             For Each file In files
                 Dim fileNode As New TreeNode(file.Name, 0, 0)
                 aNode.Nodes.Add(fileNode)
             Next
             Me.Text = "Searching subdirectories, please wait ... "
-            Dim subsubDirs = subDir.GetDirectories()
+            Dim subsubDirs = subDir.GetDirectories("*", ListAll)
             ' For an empty array UBound is -1, so this loop does not run.
             For n = 0 To UBound(subsubDirs)
                 ListBox1.Items.Add(subsubDirs(n).FullName)
@@ -249,7 +251,9 @@ Public Class Form_PrintSpooler
                     Catch ex As Exception
                     End Try
                     Try
-                        Directory.Delete(CStr(ListBox1.Items(tmpDir)), True)
+                        ' The root, the last entry, is only emptied of its own files: the spooler
+                        ' keeps its print list there.
+                        If tmpDir < itemCount Then Directory.Delete(CStr(ListBox1.Items(tmpDir)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(tmpDir))), AddressOf File.Delete)
                         Me.Text = "Deleting folder: " + ListBox1.Items(tmpDir)
                         timestamp = "[" + Date.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                         MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(tmpDir) + Environment.NewLine)

@@ -100,7 +100,7 @@ Public Class Form_WinUpdate
         If di.Exists Then
             cnodes = New TreeNode(di.Name)
             cnodes.Tag = di
-            getDirectory(di.GetDirectories, cnodes)
+            getDirectory(di.GetDirectories("*", ListAll), cnodes)
         End If
     End Sub
     Private Sub getDirectory(subDirs As IO.DirectoryInfo(), nodeToAddTo As TreeNode)
@@ -117,13 +117,13 @@ Public Class Form_WinUpdate
             aNode = New TreeNode(subSubDir.Name, 0, 0)
             nodeToAddTo.Nodes.Add(aNode)
 
-            FileName = subSubDir.GetFiles
+            FileName = subSubDir.GetFiles("*", ListAll)
             For Each FileNames In FileName
                 aFile = New TreeNode(FileNames.Name, 0, 0)
                 aNode.Nodes.Add(aFile)
             Next
             Me.Text = "Searching subdirectories, please wait ... "
-            di = subSubDir.GetDirectories
+            di = subSubDir.GetDirectories("*", ListAll)
             For i As Integer = 0 To UBound(di)
                 ListBox1.Items.Add(di(i).FullName)
             Next

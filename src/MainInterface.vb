@@ -63,6 +63,12 @@ Module MainInterface
     End Sub
 
     ''' <summary>
+    ''' Lists every entry of a folder, hidden and system ones included, and passes over a folder
+    ''' that denies listing, so that the cleanups still empty the folders that can be listed.
+    ''' </summary>
+    Public ReadOnly ListAll As New IO.EnumerationOptions With {.IgnoreInaccessible = True, .AttributesToSkip = 0}
+
+    ''' <summary>
     ''' Ends the processes, other than this program, that hold files under the folder open, so
     ''' that the folder can be deleted. A process that can't be ended leaves its file locked.
     ''' </summary>

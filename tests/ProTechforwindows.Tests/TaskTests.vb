@@ -64,6 +64,7 @@ Public Class TaskTests
         Assert.Matches("Stop Spooler(.|\n)*Emptying the print list(.|\n)*Starting Spooler", log)
         Assert.Matches(Stamp & Regex.Escape(queued), log)
         Assert.False(IO.Directory.Exists(queued))
+        Assert.True(IO.Directory.Exists(IO.Path.GetDirectoryName(queued)))
     End Sub
 
     <Fact>
@@ -92,8 +93,15 @@ Public Class TaskTests
         Dim leftOver As String = IO.Path.Combine(IO.Path.GetTempPath(), "left-over")
         IO.Directory.CreateDirectory(leftOver)
         IO.File.WriteAllText(IO.Path.Combine(leftOver, "file.tmp"), "x")
+        Dim loose As String = IO.Path.Combine(IO.Path.GetTempPath(), "loose.tmp")
+        IO.File.WriteAllText(loose, "x")
         Dim log = RunAlone(Function(m) m.CheckBoxDeleteAllTempOSFiles, Function(m) m.Label_DATOSF, "a", "Delete All Temp Data")
         Assert.Matches("user temp files(.|\n)*SuperFetch(.|\n)*Windows temp files(.|\n)*Empty RecycleBin", log)
         Assert.False(IO.Directory.Exists(leftOver))
+        Assert.False(IO.File.Exists(loose))
+        ' The folders are emptied, not removed.
+        For Each folder As String In {IO.Path.GetTempPath(), Environment.GetEnvironmentVariable("windir") & "\temp", Environment.GetEnvironmentVariable("windir") & "\prefetch"}
+            Assert.True(IO.Directory.Exists(folder), folder)
+        Next
     End Sub
 End Class
