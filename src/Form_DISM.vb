@@ -45,8 +45,6 @@ Public Class Form_DISM
         Process.SynchronizingObject = Me
 
         Process.Start()
-        Process.BeginOutputReadLine()
-        Process.BeginErrorReadLine()
 
         Try
             AddHandler Process.OutputDataReceived,
@@ -127,6 +125,10 @@ Public Class Form_DISM
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & vbCrLf)
         Finally
         End Try
+
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        Process.BeginOutputReadLine()
+        Process.BeginErrorReadLine()
 
         AddHandler Process.Exited,
             Async Sub()
@@ -216,8 +218,9 @@ Public Class Form_DISM
             MainForm.ToolStripProgressBar.Value = Int((SelectedProcesses - varPendingProcesses) / SelectedProcesses * 100)
             varTaskCompleted = True
             Timer1.Enabled = False
+            Timer2.Enabled = False
             ' ShowDialog blocks here until FormTimerBar closes. Timer1 is disabled first so its
-            ' ticks cannot enter this block again.
+            ' ticks cannot enter this block again, and Timer2 so it renames the window no more.
             FormTimerBar.ShowDialog()
         End If
     End Sub

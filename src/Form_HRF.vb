@@ -43,8 +43,6 @@ Public Class Form_HRF
     }
 
         process.Start()
-        process.BeginOutputReadLine()
-        process.BeginErrorReadLine()
 
         ' Manejar la salida estándar asincrónicamente
         Try
@@ -85,6 +83,10 @@ Public Class Form_HRF
             MsgBox(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & varMulti(52, varLanguageNumber), vbCritical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & vbCrLf)
         End Try
+
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        process.BeginOutputReadLine()
+        process.BeginErrorReadLine()
         ' Manejar la finalización del proceso
         AddHandler process.Exited, Async Sub(source, ev)
                                        Await process.WaitForExitAsync() ' the last output lines are read before Close drops them

@@ -65,8 +65,6 @@ Public Class Form_OSChkDsk
             .SynchronizingObject = Me
         } ' Asigna el formulario actual como el objeto de sincronización
         p.Start()
-        p.BeginOutputReadLine()
-        p.BeginErrorReadLine()
 
         Try
             AddHandler p.OutputDataReceived, Sub(sender, e)
@@ -98,6 +96,10 @@ Public Class Form_OSChkDsk
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & Ex.Message & vbCrLf & vbCrLf)
         Finally
         End Try
+
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        p.BeginOutputReadLine()
+        p.BeginErrorReadLine()
 
         AddHandler p.Exited, Async Sub(source As Object, ev As EventArgs)
                                  Await p.WaitForExitAsync() ' the last output lines are read before Close drops them
@@ -213,9 +215,11 @@ Public Class Form_OSChkDsk
             lblPercentage.Text = ProgressBar1.Value & "%"
             RichTextBox1_SubTitles("*** Skipping drive ", Drives(1, ChkDskProcess), " ***")
             Me.Text = "HDD CheckDisk is skipping drive " + Drives(1, ChkDskProcess) + ". Please wait ..."
-            DriveDirty = True
-            DriveChkDsk = False
-            TerminalCommandAtributes = "/c fsutil dirty set " + Drives(1, ChkDskProcess).Replace("\", "")
+            ' A skipped drive is only queried, not marked dirty, and counts as done, so the next
+            ' fixed drive is marked and scheduled in full.
+            DriveDirty = False
+            DriveChkDsk = True
+            TerminalCommandAtributes = "/c fsutil dirty query " + Drives(1, ChkDskProcess).Replace("\", "")
             ChkDskProcess += 1
             StartProcess(TerminalCommand, TerminalCommandAtributes)
 

@@ -103,9 +103,6 @@ Public Class Form_RPF
 
         Process_Name.Start()
 
-        Process_Name.BeginOutputReadLine()
-        Process_Name.BeginErrorReadLine()
-
         Try
             AddHandler Process_Name.OutputDataReceived, Sub(sender, e)
                                                             If Not String.IsNullOrEmpty(e.Data) Then
@@ -136,6 +133,10 @@ Public Class Form_RPF
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) + ex.Message + Chr(13) + Chr(10) + Chr(13) + Chr(10))
         Finally
         End Try
+
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        Process_Name.BeginOutputReadLine()
+        Process_Name.BeginErrorReadLine()
 
         ' Each command exit drives the next step, and the chain stops once RenewingPageFileProcess
         ' is set back to 0.

@@ -66,8 +66,6 @@ Public Class Form_SFC
         ' Asynchronous line reading requires the redirect flags and UseShellExecute False set
         ' above.
         process.Start()
-        process.BeginOutputReadLine()
-        process.BeginErrorReadLine()
 
         ' Modificar el método para procesar la salida en caliente:
         Try
@@ -164,6 +162,10 @@ Public Class Form_SFC
 
         End Try
 
+        ' The output is read from here on, once its handlers are attached, so no line is lost.
+        process.BeginOutputReadLine()
+        process.BeginErrorReadLine()
+
 
         ' Finaly if the process terminate, we report how it ended
         AddHandler process.Exited, Async Sub(source As Object, ev As EventArgs)
@@ -176,8 +178,9 @@ Public Class Form_SFC
                                        End Try
                                        Me.BeginInvoke(New MethodInvoker(Sub()
                                                                             ' The exit code is logged only when
-                                                                            ' varPreviousMessage is False at this point.
-                                                                            If Not varPreviousMessage Then
+                                                                            ' varPreviousMessage is False at this point
+                                                                            ' and Timer1 has not already ended the task.
+                                                                            If Not varPreviousMessage And Not varClosed Then
                                                                                 Try
                                                                                     ' The error path runs only while the starting
                                                                                     ' message form still exists and has not been
@@ -195,6 +198,7 @@ Public Class Form_SFC
                                                                                         varPendingProcesses -= 1
                                                                                         varTaskCompleted = True
                                                                                         Me.Timer1.Enabled = False
+                                                                                        Me.Timer2.Enabled = False
                                                                                         varPreviousMessage = False
                                                                                         FormTimerBar.ShowDialog()
                                                                                     End If
@@ -377,6 +381,7 @@ Public Class Form_SFC
             MainForm.ToolStripProgressBar.Value = Int((SelectedProcesses - varPendingProcesses) / SelectedProcesses * 100)
             varTaskCompleted = True
             Me.Timer1.Enabled = False
+            Me.Timer2.Enabled = False
             varPreviousMessage = False
             FormTimerBar.ShowDialog()
 

@@ -13,6 +13,8 @@ Public Class TaskTests
             Assert.Equal(mark, program.OnUi(Function(m) If(status(m).Visible, status(m).Text, "hidden")))
             Assert.Equal(100, program.OnUi(Function(m) m.ToolStripProgressBar.Value))
             Assert.False(program.OnUi(Function(m) box(m).Checked))
+            ' No task window goes on counting idle minutes (and renaming itself) once it is done.
+            Assert.False(program.OnUi(Function(m) Pro_Tech_for_windows.My.MyProject.Forms.Form_DISM.Timer2.Enabled OrElse Pro_Tech_for_windows.My.MyProject.Forms.Form_SFC.Timer2.Enabled))
             Dim log As String = program.Log()
             Assert.Contains(heading, log)
             Assert.Contains(program.OnUi(Function(m) varMulti(32, varLanguageNumber)), log)
