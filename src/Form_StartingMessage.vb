@@ -12,12 +12,13 @@ Public Class Form_StartingMessage
         ' Equal minimum and maximum sizes lock the form at 364x106.
         MaximumSize = Size
         MinimumSize = Size
+        ' The label's resources are applied first, so they do not undo its centring below.
+        ChangeLanguage(PublicVariables.varLanguageUser)
         Label1.AutoSize = False
         Label1.TextAlign = ContentAlignment.MiddleCenter
         Label1.Anchor = AnchorStyles.None
         Label1.Location = New Point((Me.ClientSize.Width - Label1.Width) \ 2, (Me.ClientSize.Height - Label1.Height) \ 2)
         MainInterface.DisableAltF4(Me)
-        ChangeLanguage(PublicVariables.varLanguageUser)
 
         Dim screenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
         Dim screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
