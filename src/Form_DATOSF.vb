@@ -171,9 +171,8 @@ Public Class Form_DATOSF
             ' lines, so the main window lists only folders that were actually removed (the root:
             ' emptied).
             Try
-                ' Eliminar la carpeta
-                ' The root, the last entry, is only emptied of its own files, as programs need it.
-                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
+                ' Eliminar la carpeta (the root, the last entry, is only emptied)
+                RemoveEntry(CStr(ListBox1.Items(i)), i = ListBox1.Items.Count - 1)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)
@@ -206,9 +205,8 @@ Public Class Form_DATOSF
             End Try
 
             Try
-                ' Eliminar la carpeta
-                ' The root, the last entry, is only emptied of its own files, as programs need it.
-                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
+                ' Eliminar la carpeta (the root, the last entry, is only emptied)
+                RemoveEntry(CStr(ListBox1.Items(i)), i = ListBox1.Items.Count - 1)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)
@@ -241,9 +239,8 @@ Public Class Form_DATOSF
             End Try
 
             Try
-                ' Eliminar la carpeta
-                ' The root, the last entry, is only emptied of its own files, as programs need it.
-                If i < ListBox1.Items.Count - 1 Then Directory.Delete(CStr(ListBox1.Items(i)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(i))), AddressOf File.Delete)
+                ' Eliminar la carpeta (the root, the last entry, is only emptied)
+                RemoveEntry(CStr(ListBox1.Items(i)), i = ListBox1.Items.Count - 1)
                 Me.Text = "Deleting folder: " + ListBox1.Items(i)
                 timestamp = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                 MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(i) & Environment.NewLine)

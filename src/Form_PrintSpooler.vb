@@ -251,9 +251,9 @@ Public Class Form_PrintSpooler
                     Catch ex As Exception
                     End Try
                     Try
-                        ' The root, the last entry, is only emptied of its own files: the spooler
-                        ' keeps its print list there.
-                        If tmpDir < itemCount Then Directory.Delete(CStr(ListBox1.Items(tmpDir)), True) Else Array.ForEach(Directory.GetFiles(CStr(ListBox1.Items(tmpDir))), AddressOf File.Delete)
+                        ' The root, the last entry, is only emptied: the spooler keeps its print
+                        ' list there.
+                        RemoveEntry(CStr(ListBox1.Items(tmpDir)), tmpDir = itemCount)
                         Me.Text = "Deleting folder: " + ListBox1.Items(tmpDir)
                         timestamp = "[" + Date.Now.ToString("yyyy-MM-dd HH:mm:ss") + "] "
                         MainForm.RichTextBox1.AppendText(timestamp & ListBox1.Items(tmpDir) + Environment.NewLine)

@@ -69,6 +69,18 @@ Module MainInterface
     Public ReadOnly ListAll As New IO.EnumerationOptions With {.IgnoreInaccessible = True, .AttributesToSkip = 0}
 
     ''' <summary>
+    ''' Removes a listed folder with all it holds. A cleanup's root is only emptied of its own
+    ''' files, as programs need it to be there; its subfolders are entries of their own.
+    ''' </summary>
+    Public Sub RemoveEntry(path As String, isRoot As Boolean)
+        If isRoot Then
+            Array.ForEach(IO.Directory.GetFiles(path), AddressOf IO.File.Delete)
+        Else
+            IO.Directory.Delete(path, True)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Ends the processes, other than this program, that hold files under the folder open, so
     ''' that the folder can be deleted. A process that can't be ended leaves its file locked.
     ''' </summary>
