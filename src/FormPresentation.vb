@@ -90,8 +90,6 @@ Public Class FormPresentation
         Dim h As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = FormStartPosition.Manual
-        ' PrimaryScreen option or you can use Screen.AllScreens property
-        Dim rec As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' The form is centred on the primary screen's full bounds. For 1920x1080 it lands at 585,
         ' 352, because 352.5 rounds to even.
         Me.SetBounds((w / 2) - (Me.Width / 2), (h / 2) - (Me.Height / 2), Me.Width, Me.Height)

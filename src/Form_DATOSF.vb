@@ -134,11 +134,9 @@ Public Class Form_DATOSF
         Dim Height_Shape As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = FormStartPosition.Manual
-        With Screen.PrimaryScreen.WorkingArea()
-            ' The form is centred on the full primary screen. With a 1920-pixel width and a
-            ' 521-pixel form, 960 - 260.5 = 699.5 rounds to 700.
-            Me.SetBounds((Width_Shape / 2) - (Me.Width / 2), (Height_Shape / 2) - (Me.Height / 2), Me.Width, Me.Height)
-        End With
+        ' The form is centred on the full primary screen. With a 1920-pixel width and a
+        ' 521-pixel form, 960 - 260.5 = 699.5 rounds to 700.
+        Me.SetBounds((Width_Shape / 2) - (Me.Width / 2), (Height_Shape / 2) - (Me.Height / 2), Me.Width, Me.Height)
         varDeleteFiles = True
         varOption = "Delete All Temp Data"
         RichTextBox1_MainTitles("Delete All Temp Data")

@@ -61,7 +61,7 @@ Public Class Form_DISM
                                     Text = "Deployment Image & Servicing Management (DISM) is repairing. Please wait ..."
                                 End If
                                 If TextData.Contains("%") = True Then
-                                    Dim PercentageData As Integer = DisplayPercentage(TextData)
+                                    DisplayPercentage(TextData)
                                     If Counter = 7 Then
                                         MainForm.RichTextBox1.AppendText(System.Environment.NewLine)
                                         MainForm.RichTextBox1.ScrollToCaret()
@@ -96,7 +96,7 @@ Public Class Form_DISM
                                     Text = "Deployment Image & Servicing Management (DISM) is repairing. Please wait ..."
                                 End If
                                 If TextData.Contains("%") = True Then
-                                    Dim PercentageData As Integer = DisplayPercentage(TextData)
+                                    DisplayPercentage(TextData)
                                     If Counter = 7 Then
                                         MainForm.RichTextBox1.AppendText(System.Environment.NewLine)
                                         MainForm.RichTextBox1.ScrollToCaret()
@@ -174,7 +174,6 @@ Public Class Form_DISM
         Dim screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
-        Dim resolution As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' The window is centred on the full bounds of the primary screen, not on its working area.
         Me.SetBounds((screenWidth / 2) - (Me.Width / 2), (screenHeight / 2) - (Me.Height / 2), Me.Width, Me.Height)
         CurrentlyProcess = "DISM"

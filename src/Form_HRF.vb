@@ -108,10 +108,9 @@ Public Class Form_HRF
 
     Private Sub Form_HRF_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim provider As CodePagesEncodingProvider = CodePagesEncodingProvider.Instance
         ' Code page 850 is not available on .NET 8 until this provider is registered, so this must
         ' run before StartProcess, whose encodings call Encoding.GetEncoding(850).
-        Encoding.RegisterProvider(provider)
+        Encoding.RegisterProvider(CodePagesEncodingProvider.Instance)
 
         ' Scaling is turned off so the fixed size below replaces the designer's size and cannot
         ' change with the font.
@@ -171,7 +170,6 @@ Public Class Form_HRF
         StartPosition = System.Windows.Forms.FormStartPosition.Manual
 
 
-        Dim WorkingRectangle As System.Drawing.Rectangle = Screen.PrimaryScreen.WorkingArea
         ' Centers on the full primary screen bounds. With 1920x1080 and a 521x86 form this gives
         ' 960 - 260.5 = 699.5, which rounds to 700, and 540 - 43 = 497.
         SetBounds((DesktopWidth / 2) - (Me.Width / 2), (DesktopHeight / 2) - (Me.Height / 2), Me.Width, Me.Height)

@@ -42,16 +42,13 @@ Public Class Form_NCR
 
         ' Salida estándar
         AddHandler proc.OutputDataReceived, Sub(sender, e)
-                                                ' The event args are copied into a local so the
-                                                ' deferred UI call keeps this line's data. Empty
-                                                ' lines and the null that ends the stream are not
-                                                ' logged.
-                                                Dim e2 = e
-                                                If Not String.IsNullOrEmpty(e2.Data) Then
+                                                ' Empty lines and the null that ends the stream
+                                                ' are not logged.
+                                                If Not String.IsNullOrEmpty(e.Data) Then
                                                     BeginInvoke(New MethodInvoker(
                                                     Sub()
                                                         timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
-                                                        TextData = "[" & timestamp & "] " & e2.Data
+                                                        TextData = "[" & timestamp & "] " & e.Data
                                                         MainForm.RichTextBox1.AppendText(TextData & Environment.NewLine)
                                                         MainForm.RichTextBox1.ScrollToCaret()
                                                     End Sub))
@@ -60,12 +57,11 @@ Public Class Form_NCR
 
         ' Errores
         AddHandler proc.ErrorDataReceived, Sub(sender, e)
-                                               Dim e3 = e
-                                               If Not String.IsNullOrEmpty(e3.Data) Then
+                                               If Not String.IsNullOrEmpty(e.Data) Then
                                                    BeginInvoke(New MethodInvoker(
                                                    Sub()
                                                        timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
-                                                       TextData = "[" & timestamp & "] " & e3.Data
+                                                       TextData = "[" & timestamp & "] " & e.Data
                                                        MainForm.RichTextBox1.AppendText(TextData & Environment.NewLine)
                                                        MainForm.RichTextBox1.ScrollToCaret()
                                                    End Sub))
@@ -134,7 +130,6 @@ Public Class Form_NCR
         Dim ScreenResolutionHeight As Integer = Screen.PrimaryScreen.Bounds.Height
         WindowState = FormWindowState.Normal
         StartPosition = FormStartPosition.Manual
-        Dim workingRectangle As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' The form is centred on the full bounds of the primary screen. At 1920x1080 with a 521x86
         ' form, it is placed at about (700, 497).
         SetBounds((ScreenResolutionWidth / 2) - (Width / 2), (ScreenResolutionHeight / 2) - (Height / 2), Width, Height)

@@ -203,7 +203,6 @@ Public Class Form_PrintSpooler
         Dim varScreenHeight = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = FormStartPosition.Manual
-        Dim rect As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' The form is centered on the full screen bounds. Example: a 1920 px screen and a 521 px
         ' form give 960 - 260.5 = 699.5, which CInt rounds to 700.
         Me.SetBounds(CInt(varScreenWidth / 2 - Me.Width / 2), CInt(varScreenHeight / 2 - Me.Height / 2), Me.Width, Me.Height)

@@ -206,7 +206,6 @@ Public Class Form_RPF
         Dim ScreenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = FormStartPosition.Manual
-        Dim r As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
         ' Centering uses the full primary screen bounds, not the working area.
         Me.SetBounds((ScreenWidth / 2) - (Me.Width / 2), (ScreenHeight / 2) - ((Me.Height) / 2), Me.Width, Me.Height)
 

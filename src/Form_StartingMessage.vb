@@ -24,7 +24,6 @@ Public Class Form_StartingMessage
         Dim screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
         WindowState = FormWindowState.Normal
         StartPosition = FormStartPosition.Manual
-        Dim desktopSize As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' Centres on the full screen bounds, not the working area. On a 1920x1080 screen with a
         ' 364x106 form, it lands at (778, 487).
         SetBounds(CInt((screenWidth / 2) - (Width / 2)), CInt((screenHeight / 2) - (Height / 2)), Width, Height)

@@ -193,7 +193,6 @@ Public Class Form_WinUpdate
         Dim screenheight As Integer = Screen.PrimaryScreen.Bounds.Height
         Me.WindowState = FormWindowState.Normal
         Me.StartPosition = FormStartPosition.Manual
-        Dim r As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' Centers the form on the full bounds of the primary screen, not on its working area.
         ' Example: width 1920 gives 960 − 260.5 = 699.5, which converts to 700.
         Me.SetBounds((screenwidth / 2) - (Me.Width / 2), (screenheight / 2) - (Me.Height / 2), Me.Width, Me.Height)
