@@ -25,7 +25,7 @@ Public Class FormPresentation
         ' The regex keeps only digits, dots and underscores, then three characters are read as a
         ' number. For "10.0.22631" this gives "10.", which is 10. Windows 11 also reports 10.0, so
         ' it passes, while "6.1.7601" gives 6.1 and is rejected.
-        OSDetected = Val(LeftString(Regex.Replace(System.Runtime.InteropServices.RuntimeInformation.OSDescription.ToString(), "[^0-9.0-9_]+", ""), 3))
+        OSDetected = Val(LeftString(Regex.Replace(System.Runtime.InteropServices.RuntimeInformation.OSDescription, "[^0-9.0-9_]+", ""), 3))
         If Val(OSDetected) >= 10.0 Then
             varLanguageOS = System.Threading.Thread.CurrentThread.CurrentCulture.Name
             ' "Default" is replaced once by a mapped culture and saved, so later runs skip

@@ -23,17 +23,17 @@ Public Class Form_OSChkDsk
         TerminalCommand = SysMainDirectory & "\cmd.exe"
         allDrives = System.IO.DriveInfo.GetDrives()
         For Each drive As System.IO.DriveInfo In allDrives
-            If drive.Name.ToString Is Nothing = False Then
+            If drive.Name IsNot Nothing Then
                 ReDim Preserve Drives(8, CountDrives)
                 ' Properties such as VolumeLabel, DriveFormat and TotalSize throw on a drive that
                 ' is not ready. Resume Next leaves those cells empty but still counts the drive.
                 On Error Resume Next
-                Drives(0, CountDrives) = drive.VolumeLabel.ToString
-                Drives(1, CountDrives) = drive.Name.ToString
+                Drives(0, CountDrives) = drive.VolumeLabel
+                Drives(1, CountDrives) = drive.Name
                 Drives(2, CountDrives) = drive.DriveType.ToString
                 If drive.DriveType.ToString = "Fixed" Then CountFixedDrives += 1
                 Drives(3, CountDrives) = drive.IsReady
-                Drives(4, CountDrives) = drive.DriveFormat.ToString
+                Drives(4, CountDrives) = drive.DriveFormat
                 Drives(7, CountDrives) = drive.RootDirectory.ToString
                 ' Bytes are converted to MB, so 1,073,741,824 bytes becomes "1,024.00". The
                 ' separators follow the current culture.

@@ -160,7 +160,7 @@ Public Class Form_PrintSpooler
         ProgressBar1.Size = New Size(390, 23)
         ProgressBar1.MaximumSize = ProgressBar1.Size
         ProgressBar1.MinimumSize = ProgressBar1.Size
-        ProgressBar1.Anchor = CType(AnchorStyles.Top Or AnchorStyles.Left, AnchorStyles)
+        ProgressBar1.Anchor = AnchorStyles.Top Or AnchorStyles.Left
         'This code sets the maximum and minimum size of the form to its current size, effectively preventing it from changing size when maximized or minimized.
         Close_FormTimeBar()
         MainInterface.DisableAltF4(Me)

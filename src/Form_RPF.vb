@@ -36,20 +36,20 @@ Public Class Form_RPF
         TerminalCommand = SysMainDirectory + "\cmd.exe"
 
         For Each s As IO.DriveInfo In allDrives
-            If s.Name.ToString IsNot Nothing Then
+            If s.Name IsNot Nothing Then
                 ReDim Preserve Drives(8, CountDrives)
                 ' Drives that are not ready throw on VolumeLabel, DriveFormat and the size
                 ' properties, so the failing field is skipped and stays Nothing.
                 On Error Resume Next
-                Drives(0, CountDrives) = CStr(s.VolumeLabel.ToString) 'Volume Name
-                Drives(1, CountDrives) = CStr(s.Name.ToString) ' Letter Drives 
-                Drives(2, CountDrives) = CStr(s.DriveType.ToString) ' [Network][USB][CD-ROM]
-                If CStr(s.DriveType.ToString) = "Fixed" Then
+                Drives(0, CountDrives) = s.VolumeLabel 'Volume Name
+                Drives(1, CountDrives) = s.Name ' Letter Drives 
+                Drives(2, CountDrives) = s.DriveType.ToString ' [Network][USB][CD-ROM]
+                If s.DriveType.ToString = "Fixed" Then
                     CountFixedDrives += 1
                 End If
                 Drives(3, CountDrives) = s.IsReady
-                Drives(4, CountDrives) = CStr(s.DriveFormat.ToString)
-                Drives(7, CountDrives) = CStr(s.RootDirectory.ToString)
+                Drives(4, CountDrives) = s.DriveFormat
+                Drives(7, CountDrives) = s.RootDirectory.ToString
                 ' Bytes are shown as megabytes with two decimals, so 1073741824 bytes gives
                 ' "1,024.00" in a culture that uses a comma for thousands.
                 Drives(5, CountDrives) = Format(s.TotalSize / 1024 / 1024, "N2")
@@ -110,7 +110,7 @@ Public Class Form_RPF
                                                                 ' posted to the UI thread before it is written to
                                                                 ' the main log.
                                                                 Me.BeginInvoke(New MethodInvoker(Sub()
-                                                                                                     timestamp = CStr(DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"))
+                                                                                                     timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                                                                                      TextData = "[" + timestamp + "] " + e.Data
                                                                                                      MainForm.RichTextBox1.AppendText(TextData & Environment.NewLine)
                                                                                                      MainForm.RichTextBox1.ScrollToCaret()
@@ -120,7 +120,7 @@ Public Class Form_RPF
             AddHandler Process_Name.ErrorDataReceived, Sub(sender, e)
                                                             If Not String.IsNullOrEmpty(e.Data) Then
                                                                 Me.BeginInvoke(New MethodInvoker(Sub()
-                                                                                                     timestamp = CStr(DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"))
+                                                                                                     timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                                                                                      TextData = "[" + timestamp + "] " + e.Data
                                                                                                      MainForm.RichTextBox1.AppendText(TextData & Environment.NewLine)
                                                                                                      MainForm.RichTextBox1.ScrollToCaret()
@@ -232,13 +232,13 @@ Public Class Form_RPF
             MainForm.CheckBoxRenewingPageFile.Checked = False
             MainForm.Label_RPF.Visible = True
             ' A red "r" is the failure marker, and the green "a" in step 4 is the success marker.
-            MainForm.Label_RPF.Text = CStr("r")
+            MainForm.Label_RPF.Text = "r"
             MainForm.Label_RPF.ForeColor = Color.Red
             MainForm.Label_RPF.Visible = True
             varPendingProcesses -= 1
             ' For example, with 4 selected tasks and 3 still pending, the bar shows (4 - 3) / 4 *
             ' 100 = 25.
-            MainForm.ToolStripProgressBar.Value = CInt(Int(CDbl(SelectedProcesses - varPendingProcesses) / CDbl(SelectedProcesses) * 100))
+            MainForm.ToolStripProgressBar.Value = CInt(Int((SelectedProcesses - varPendingProcesses) / SelectedProcesses * 100))
             varTaskCompleted = True
             FormTimerBar.ShowDialog()
         End If
@@ -274,11 +274,11 @@ Public Class Form_RPF
                         ' Counter is reset after the last file, so the next exit moves the chain
                         ' on to step 3.
                         If Counter = HowManyPageFileExist Then
-                            Counter = CInt(0)
+                            Counter = 0
                         End If
                     End If
                 Else
-                    Counter = CInt(0)
+                    Counter = 0
                 End If
             Case 3
                 ProgressBar1.Value = 33.333333333333336 * (RenewingPageFileProcess - 1)
@@ -294,11 +294,11 @@ Public Class Form_RPF
                 ' Setting this to 0 makes the Exited check fail, which ends the chain.
                 RenewingPageFileProcess = 0
                 MainForm.CheckBoxRenewingPageFile.Checked = False
-                MainForm.Label_RPF.Text = CStr("a")
+                MainForm.Label_RPF.Text = "a"
                 MainForm.Label_RPF.ForeColor = Color.DarkGreen
                 MainForm.Label_RPF.Visible = True
                 varPendingProcesses -= 1
-                MainForm.ToolStripProgressBar.Value = CInt(Int(CDbl(SelectedProcesses - varPendingProcesses) / CDbl(SelectedProcesses) * 100))
+                MainForm.ToolStripProgressBar.Value = CInt(Int((SelectedProcesses - varPendingProcesses) / SelectedProcesses * 100))
                 varTaskCompleted = True
                 FormTimerBar.ShowDialog()
         End Select

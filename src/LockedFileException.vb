@@ -25,7 +25,7 @@ Public Class LockedFileException
     End Sub
     Public Overrides Function ToString() As String
         Dim tStrBldr As New StringBuilder
-        tStrBldr.Append("File has been locked by:" & String.Join(",", If(_OtherProcesses, New List(Of Process))).ToString.ToString & vbLf)
+        tStrBldr.Append("File has been locked by:" & String.Join(",", If(_OtherProcesses, New List(Of Process))) & vbLf)
         If _InnerException IsNot Nothing Then
             tStrBldr.Append(_InnerException.ToString)
         End If
