@@ -6,7 +6,7 @@ Public Class Form_DATOSF
 
     ReadOnly SysMainDirectory As String = Environment.SystemDirectory
     ReadOnly TerminalCommand As String = SysMainDirectory + "\cmd.exe"
-    ReadOnly TerminalCommandAtributes As String = 0
+    ReadOnly TerminalCommandArguments As String = 0
     Dim varOption As String = 0
     Dim DeleteAllTempProcess As Integer = 0
     ReadOnly SysTempDirectory As String = My.Computer.FileSystem.SpecialDirectories.Temp

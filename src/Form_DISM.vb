@@ -9,7 +9,7 @@ Public Class Form_DISM
     Dim Counter As Integer = 0
     Dim SysMainDirectory As String = Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory + "\cmd.exe"
-    Dim TerminalCommandAtributes As String
+    Dim TerminalCommandArguments As String
     Dim PercentageBar As String
     Dim TextData As String
     Dim varClosed As Boolean = False

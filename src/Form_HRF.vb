@@ -10,7 +10,7 @@ Public Class Form_HRF
     ''' <summary>
     ''' A String initialised with 0 holds "0" until a command is assigned.
     ''' </summary>
-    Dim TerminalCommandAtributes As String = 0
+    Dim TerminalCommandArguments As String = 0
     Dim HiberfilResetProcess As Integer = 0
     ''' <summary>
     ''' Compared against "Hibernation Reset File" in the Exited handler; Load sets it before the
@@ -181,7 +181,7 @@ Public Class Form_HRF
         RichTextBox1_SubTitles("*** Disable Hibernation ***", "", "")
 
 
-        TerminalCommandAtributes = "/c powercfg /h off"
+        TerminalCommandArguments = "/c powercfg /h off"
 
         timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
         TextData = "[" & timestamp & "] "
@@ -191,7 +191,7 @@ Public Class Form_HRF
 
         Me.Text = "Hibernation Reset File is disabling hibernation. Please wait ..."
 
-        StartProcess(TerminalCommand, TerminalCommandAtributes)
+        StartProcess(TerminalCommand, TerminalCommandArguments)
 
     End Sub
 
@@ -214,14 +214,14 @@ Public Class Form_HRF
 
                 RichTextBox1_SubTitles("*** Enable Hibernation ***", "", "")
 
-                TerminalCommandAtributes = "/c  powercfg /h on"
+                TerminalCommandArguments = "/c  powercfg /h on"
 
                 timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                 TextData = "[" & timestamp & "] "
                 MainForm.RichTextBox1.AppendText(TextData & " " & varMulti(46, varLanguageNumber))
                 MainForm.RichTextBox1.AppendText(Environment.NewLine)
 
-                StartProcess(TerminalCommand, TerminalCommandAtributes)
+                StartProcess(TerminalCommand, TerminalCommandArguments)
             Case 3
                 Me.Text = "Hibernation Reset File its Ready ..."
                 ProgressBar1.Value = 50 * (HiberfilResetProcess - 1)

@@ -6,7 +6,7 @@ Public Class Form_NCR
     ' Variables
     Private SysMainDirectory As String = System.Environment.SystemDirectory
     Private TerminalCommand As String = SysMainDirectory & "\cmd.exe"
-    Private TerminalCommandAtributes As String = 0
+    Private TerminalCommandArguments As String = 0
     Private FlushDNSProcess As Integer = 0
     Private varOption As String = 0
 
@@ -137,7 +137,7 @@ Public Class Form_NCR
         varOption = "Network Cache Reset"
         RichTextBox1_MainTitles("Network Cache Reset")
         RichTextBox1_SubTitles("*** Flush DNS ***", "", "")
-        TerminalCommandAtributes = "\" & "ipconfig.exe /flushdns"
+        TerminalCommandArguments = "\" & "ipconfig.exe /flushdns"
         Text = "Network Cache Reset is flushing DNS. Please wait ..."
         StartProcess(SysMainDirectory & "\cmd.exe", "/c " & SysMainDirectory & "\" & "ipconfig.exe /flushdns")
     End Sub

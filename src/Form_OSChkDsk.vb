@@ -6,7 +6,7 @@ Imports Module_PublicFunctions
 Public Class Form_OSChkDsk
     Dim SysMainDirectory As String = Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory & "\cmd.exe"
-    Dim TerminalCommandAtributes As String = 0
+    Dim TerminalCommandArguments As String = 0
     Dim FlushDNSProcess As Integer = 0
     Dim varOption As String = 0
     Dim ChkDskProcess As Integer = -1
@@ -178,8 +178,8 @@ Public Class Form_OSChkDsk
         DriveChkDsk = False
         DriveDirty = True
         ' Replace turns "C:\" into "C:", the form that fsutil and chkntfs take.
-        TerminalCommandAtributes = "/c fsutil dirty set " & SysOSDrive.Replace("\", "")
-        StartProcess(TerminalCommand, TerminalCommandAtributes)
+        TerminalCommandArguments = "/c fsutil dirty set " & SysOSDrive.Replace("\", "")
+        StartProcess(TerminalCommand, TerminalCommandArguments)
     End Sub
     Function FN_ChkDskProcess()
         ' Step 0 applies only when the system drive is the first entry and its dirty bit has just
@@ -187,9 +187,9 @@ Public Class Form_OSChkDsk
         If ChkDskProcess = 0 And Drives(2, 0) = "Fixed" And DriveChkDsk = False And DriveDirty = True And SysOSDrive = Drives(1, ChkDskProcess) Then
             DriveDirty = False
             DriveChkDsk = True
-            TerminalCommandAtributes = "/c chkntfs /c " & SysOSDrive.Replace("\", "")
+            TerminalCommandArguments = "/c chkntfs /c " & SysOSDrive.Replace("\", "")
             ChkDskProcess += 1
-            StartProcess(TerminalCommand, TerminalCommandAtributes)
+            StartProcess(TerminalCommand, TerminalCommandArguments)
 
         ElseIf DriveDirty = False And Drives(2, ChkDskProcess) = "Fixed" Then
             ' Progress counts drives already done. For example, with 3 drives and index 1,
@@ -200,15 +200,15 @@ Public Class Form_OSChkDsk
             Me.Text = "HDD CheckDisk is scheduling drive " + Drives(1, ChkDskProcess) + ". Please wait ..."
             DriveDirty = True
             DriveChkDsk = False
-            TerminalCommandAtributes = "/c fsutil dirty set " + Drives(1, ChkDskProcess).Replace("\", "")
-            StartProcess(TerminalCommand, TerminalCommandAtributes)
+            TerminalCommandArguments = "/c fsutil dirty set " + Drives(1, ChkDskProcess).Replace("\", "")
+            StartProcess(TerminalCommand, TerminalCommandArguments)
 
         ElseIf DriveChkDsk = False And Drives(2, ChkDskProcess) = "Fixed" Then
             DriveDirty = False
             DriveChkDsk = True
-            TerminalCommandAtributes = "/c chkntfs /c " + Drives(1, ChkDskProcess).Replace("\", "")
+            TerminalCommandArguments = "/c chkntfs /c " + Drives(1, ChkDskProcess).Replace("\", "")
             ChkDskProcess += 1
-            StartProcess(TerminalCommand, TerminalCommandAtributes)
+            StartProcess(TerminalCommand, TerminalCommandArguments)
 
         Else
             ProgressBar1.Value = CInt(100 / (CountDrives - 1) * ChkDskProcess)
@@ -219,9 +219,9 @@ Public Class Form_OSChkDsk
             ' fixed drive is marked and scheduled in full.
             DriveDirty = False
             DriveChkDsk = True
-            TerminalCommandAtributes = "/c fsutil dirty query " + Drives(1, ChkDskProcess).Replace("\", "")
+            TerminalCommandArguments = "/c fsutil dirty query " + Drives(1, ChkDskProcess).Replace("\", "")
             ChkDskProcess += 1
-            StartProcess(TerminalCommand, TerminalCommandAtributes)
+            StartProcess(TerminalCommand, TerminalCommandArguments)
 
         End If
         Return Nothing

@@ -5,7 +5,7 @@ Imports System.Threading.Thread
 Public Class Form_PrintSpooler
     Dim SysMainDirectory As String = System.Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory + "\cmd.exe"
-    Dim TerminalCommandAtributes As String = CStr(0)
+    Dim TerminalCommandArguments As String = CStr(0)
     Dim RenewingPrintSpoolerProcess As Integer = 0
     Private varOption As String = CStr(0)
     Dim Counter As Integer = 0
@@ -134,7 +134,7 @@ Public Class Form_PrintSpooler
         Me.Text = "Indexing subdirectories, please wait ... "
         ' Sorted is switched off while rebuilding and restored afterwards. This way the list order
         ' only changes if the box was already sorted.
-        Dim X As Boolean = ListBox1.Sorted
+        Dim sortedOrNot As Boolean = ListBox1.Sorted
         ListBox1.Sorted = False
         Dim toList As List(Of String) = ListBox1.Items.Cast(Of String)().ToList()
         ' Distinct is needed because each sub-subdirectory is added once by the loop above and
@@ -143,7 +143,7 @@ Public Class Form_PrintSpooler
         Dim noDuplicates = toList.Where(Function(s) Not s.Contains("VSTelem") AndAlso Not s.Contains("hxw") AndAlso Not s.Contains("MetadataAsSource")).Distinct().ToList()
         ListBox1.Items.Clear()
         ListBox1.Items.AddRange(noDuplicates.ToArray)
-        ListBox1.Sorted = X
+        ListBox1.Sorted = sortedOrNot
     End Sub
 
     Private Sub Form_PrintSpooler_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -9,7 +9,7 @@ Public Class Form_RPF
     ''' </summary>
     Dim SysMainDirectory As String = Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory + "\cmd.exe"
-    Dim TerminalCommandAtributes As String = CStr(0)
+    Dim TerminalCommandArguments As String = CStr(0)
     Dim RenewingPageFileProcess As Integer = 0
     Dim varOption As String = CStr(0)
     Dim ComputerName As String = My.Computer.Name
@@ -59,20 +59,20 @@ Public Class Form_RPF
             End If
         Next
 
-        Dim SysPageFileExistFolderOnly As String
-        SysPageFileExistFolderOnly = Nothing
+        Dim SysPageFilePath As String
+        SysPageFilePath = Nothing
 
         For i As Integer = 0 To CountDrives - 1
             If Drives(2, i) = "Fixed" Then
                 ' Only pagefile.sys in the root of each fixed drive is looked for.
-                SysPageFileExistFolderOnly = Drives(1, i) + "pagefile.sys"
-                If My.Computer.FileSystem.FileExists(SysPageFileExistFolderOnly) Then
+                SysPageFilePath = Drives(1, i) + "pagefile.sys"
+                If My.Computer.FileSystem.FileExists(SysPageFilePath) Then
                     SysPageFileExist = True
                     HowManyPageFileExist += 1
                     ReDim Preserve SysPageFile(HowManyPageFileExist)
                     ' Backslashes are doubled because the path goes inside a WQL string literal,
                     ' so C:\pagefile.sys becomes C:\\pagefile.sys.
-                    SysPageFile(HowManyPageFileExist) = SysPageFileExistFolderOnly.Replace("\", "\\")
+                    SysPageFile(HowManyPageFileExist) = SysPageFilePath.Replace("\", "\\")
                 End If
             End If
         Next
@@ -95,16 +95,16 @@ Public Class Form_RPF
 
         ' With SynchronizingObject set to the form, Exited is raised on the UI thread, so its
         ' handler can touch controls directly.
-        Dim Process_Name As Process = New Process() With {
+        Dim proc As Process = New Process() With {
             .StartInfo = processInfo,
             .EnableRaisingEvents = True,
             .SynchronizingObject = Me
         }
 
-        Process_Name.Start()
+        proc.Start()
 
         Try
-            AddHandler Process_Name.OutputDataReceived, Sub(sender, e)
+            AddHandler proc.OutputDataReceived, Sub(sender, e)
                                                             If Not String.IsNullOrEmpty(e.Data) Then
                                                                 ' Output arrives on a pool thread, so each line is
                                                                 ' posted to the UI thread before it is written to
@@ -117,7 +117,7 @@ Public Class Form_RPF
                                                                                                  End Sub))
                                                             End If
                                                         End Sub
-            AddHandler Process_Name.ErrorDataReceived, Sub(sender, e)
+            AddHandler proc.ErrorDataReceived, Sub(sender, e)
                                                             If Not String.IsNullOrEmpty(e.Data) Then
                                                                 Me.BeginInvoke(New MethodInvoker(Sub()
                                                                                                      timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
@@ -135,16 +135,16 @@ Public Class Form_RPF
         End Try
 
         ' The output is read from here on, once its handlers are attached, so no line is lost.
-        Process_Name.BeginOutputReadLine()
-        Process_Name.BeginErrorReadLine()
+        proc.BeginOutputReadLine()
+        proc.BeginErrorReadLine()
 
         ' Each command exit drives the next step, and the chain stops once RenewingPageFileProcess
         ' is set back to 0.
-        AddHandler Process_Name.Exited, Async Sub(source, ev)
-                                            With Process_Name
+        AddHandler proc.Exited, Async Sub(source, ev)
+                                            With proc
                                                 Await .WaitForExitAsync() ' the last output lines are read before Close drops them
                                                 .Close()
-                                                If Process_Name IsNot Nothing Then Process_Name.Dispose()
+                                                If proc IsNot Nothing Then proc.Dispose()
                                             End With
                                             MainForm.RichTextBox1.AppendText(Chr(13) + Chr(10))
                                             MainForm.RichTextBox1.ScrollToCaret()
@@ -217,8 +217,8 @@ Public Class Form_RPF
             Me.Text = "Renewing PageFile is disabling PageFile System. Please wait ..."
             ' This is step 1. Automatic management is turned off before the pagefileset entries
             ' are deleted in step 2.
-            TerminalCommandAtributes = "/c wmic computersystem where name=" + Chr(34) + ComputerName + Chr(34) + " set AutomaticManagedPageFile=False"
-            StartProcess(TerminalCommand, TerminalCommandAtributes)
+            TerminalCommandArguments = "/c wmic computersystem where name=" + Chr(34) + ComputerName + Chr(34) + " set AutomaticManagedPageFile=False"
+            StartProcess(TerminalCommand, TerminalCommandArguments)
         Else
             ' With no page file found, the task is closed at once as failed, but it still counts
             ' toward the pending tasks.
@@ -266,11 +266,11 @@ Public Class Form_RPF
                     If SysPageFile(Counter) IsNot Nothing Then
                         RichTextBox1_SubTitles("*** Deleting Old PageFile System ***" + SysPageFile(Counter), "", "")
                         Me.Text = "Renewing PageFile is deleting Old PageFile System. " + SysPageFile(Counter) + " Please wait ..."
-                        TerminalCommandAtributes = "/c wmic pagefileset where name=" + Chr(34) + SysPageFile(Counter) + Chr(34) + " delete"
+                        TerminalCommandArguments = "/c wmic pagefileset where name=" + Chr(34) + SysPageFile(Counter) + Chr(34) + " delete"
                         ' This one-second wait runs on the UI thread, since it is called from the
                         ' Exited handler.
                         Threading.Thread.Sleep(1000)
-                        StartProcess(TerminalCommand, TerminalCommandAtributes)
+                        StartProcess(TerminalCommand, TerminalCommandArguments)
                         ' Counter is reset after the last file, so the next exit moves the chain
                         ' on to step 3.
                         If Counter = HowManyPageFileExist Then
@@ -285,8 +285,8 @@ Public Class Form_RPF
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** Enable PageFile System ***", "", "")
                 Me.Text = "Renewing PageFile is enabling PageFile System. Please wait ..."
-                TerminalCommandAtributes = "/c wmic computersystem where name=" + Chr(34) + ComputerName + Chr(34) + " set AutomaticManagedPageFile=True"
-                StartProcess(TerminalCommand, TerminalCommandAtributes)
+                TerminalCommandArguments = "/c wmic computersystem where name=" + Chr(34) + ComputerName + Chr(34) + " set AutomaticManagedPageFile=True"
+                StartProcess(TerminalCommand, TerminalCommandArguments)
             Case 4
                 Me.Text = "Renewing PageFile its Ready ..."
                 ProgressBar1.Value = 33.333333333333336 * (RenewingPageFileProcess - 1)

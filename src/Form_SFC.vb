@@ -10,7 +10,7 @@ Public Class Form_SFC
     Dim Counter As Integer = 0
     Dim SysMainDirectory As String = Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory & "\cmd.exe"
-    Dim TerminalCommandAtributes As String    ' Add here parameters to the command
+    Dim TerminalCommandArguments As String    ' Add here parameters to the command
     Dim PercentageBar As String
     Dim TextData As String
     ' -------------------------------------------------------------------------------------------------------------------------
@@ -300,10 +300,10 @@ Public Class Form_SFC
         RichTextBox1_SubTitles("*** SFC with Scannow ***", "", "")
         Me.Text = "Windows System File Checker (SFC) is starting. Please wait ..."
         ' Insert here the params for the FileName Command
-        TerminalCommandAtributes = "/c " & SysMainDirectory & "\sfc.exe /scannow"
+        TerminalCommandArguments = "/c " & SysMainDirectory & "\sfc.exe /scannow"
         ' The arguments contain "sfc.exe", which switches the streams to Unicode decoding in
         ' StartProcess.
-        StartProcess(TerminalCommand, TerminalCommandAtributes)
+        StartProcess(TerminalCommand, TerminalCommandArguments)
 
     End Sub
 

@@ -23,12 +23,12 @@ Public Class Form_WinUpdate
             .StandardErrorEncoding = System.Text.Encoding.GetEncoding(850)
            }
 
-        Dim pSi As New Process() With {
+        Dim proc As New Process() With {
             .StartInfo = psiProcStartInfo,
             .EnableRaisingEvents = True,
             .SynchronizingObject = Me
         }
-        AddHandler pSi.OutputDataReceived, Sub(sender, e)
+        AddHandler proc.OutputDataReceived, Sub(sender, e)
 
                                                If Not String.IsNullOrEmpty(e.Data) Then
                                                    ' BeginInvoke queues the append on the form's UI
@@ -43,7 +43,7 @@ Public Class Form_WinUpdate
                                                                                     End Sub))
                                                End If
                                            End Sub
-        AddHandler pSi.ErrorDataReceived, Sub(sender, e)
+        AddHandler proc.ErrorDataReceived, Sub(sender, e)
                                               If Not String.IsNullOrEmpty(e.Data) Then
                                                   Me.BeginInvoke(New MethodInvoker(Sub()
                                                                                        timestamp = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
@@ -58,10 +58,10 @@ Public Class Form_WinUpdate
         ' Each step runs one command and returns; this handler starts the next step when that
         ' command exits. Steps 1 to 21 advance this way, and step 21 starts no process, so the
         ' chain ends there.
-        AddHandler pSi.Exited, Async Sub(source As Object, ev As EventArgs)
-                                   Await pSi.WaitForExitAsync() ' the last output lines are read before Close drops them
-                                   pSi.Close()
-                                   If pSi IsNot Nothing Then pSi.Dispose()
+        AddHandler proc.Exited, Async Sub(source As Object, ev As EventArgs)
+                                   Await proc.WaitForExitAsync() ' the last output lines are read before Close drops them
+                                   proc.Close()
+                                   If proc IsNot Nothing Then proc.Dispose()
                                    MainForm.RichTextBox1.AppendText(vbCrLf)
                                    MainForm.RichTextBox1.ScrollToCaret()
                                    ' Only chains while this form is running the Windows Update
@@ -74,11 +74,11 @@ Public Class Form_WinUpdate
 
                                End Sub
         Try
-            pSi.Start()
+            proc.Start()
             ' Async reads can only begin after Start; both streams are read so the child cannot
             ' block on a full pipe.
-            pSi.BeginOutputReadLine()
-            pSi.BeginErrorReadLine()
+            proc.BeginOutputReadLine()
+            proc.BeginErrorReadLine()
         Catch ex As Exception
             ' If Start throws, no Exited event is raised, so the sequence stops at the current
             ' step and the form stays open.
@@ -105,45 +105,45 @@ Public Class Form_WinUpdate
     End Sub
     Private Sub getDirectory(subDirs As IO.DirectoryInfo(), nodeToAddTo As TreeNode)
         Dim aNode As TreeNode
-        Dim di As IO.DirectoryInfo()
-        Dim subSubDir As IO.DirectoryInfo
-        Dim FileName As [IO].FileInfo()
-        Dim FileNames As [IO].FileInfo
+        Dim subsubDirs As IO.DirectoryInfo()
+        Dim subDir As IO.DirectoryInfo
+        Dim files As [IO].FileInfo()
+        Dim file As [IO].FileInfo
         Dim aFile As TreeNode
-        Dim bln As Boolean
-        Dim lst, lst1 As Generic.List(Of String)
-        For Each subSubDir In subDirs
-            ListBox1.Items.Add(subSubDir.FullName)
-            aNode = New TreeNode(subSubDir.Name, 0, 0)
+        Dim sortedOrNot As Boolean
+        Dim subItems, noRepeat As Generic.List(Of String)
+        For Each subDir In subDirs
+            ListBox1.Items.Add(subDir.FullName)
+            aNode = New TreeNode(subDir.Name, 0, 0)
             nodeToAddTo.Nodes.Add(aNode)
 
-            FileName = subSubDir.GetFiles("*", ListAll)
-            For Each FileNames In FileName
-                aFile = New TreeNode(FileNames.Name, 0, 0)
+            files = subDir.GetFiles("*", ListAll)
+            For Each file In files
+                aFile = New TreeNode(file.Name, 0, 0)
                 aNode.Nodes.Add(aFile)
             Next
             Me.Text = "Searching subdirectories, please wait ... "
-            di = subSubDir.GetDirectories("*", ListAll)
-            For i As Integer = 0 To UBound(di)
-                ListBox1.Items.Add(di(i).FullName)
+            subsubDirs = subDir.GetDirectories("*", ListAll)
+            For i As Integer = 0 To UBound(subsubDirs)
+                ListBox1.Items.Add(subsubDirs(i).FullName)
             Next
-            If di.Length > 0 Then
-                getDirectory(di, aNode)
+            If subsubDirs.Length > 0 Then
+                getDirectory(subsubDirs, aNode)
             End If
         Next
         Me.Text = "Indexing subdirectories, please wait ... "
-        bln = ListBox1.Sorted
+        sortedOrNot = ListBox1.Sorted
         ' Sorting is turned off while the list is rebuilt, and the previous setting is restored
         ' afterwards.
         ListBox1.Sorted = False
-        lst = ListBox1.Items.Cast(Of String).ToList()
+        subItems = ListBox1.Items.Cast(Of String).ToList()
         ' Distinct is needed because every subdirectory is added twice: once by its parent's loop
         ' below and again when the recursion visits it. Paths containing the three filtered
         ' substrings are dropped from the list.
-        lst1 = lst.Where(Function(s) Not s.Contains("VSTelem") AndAlso Not s.Contains("hxw") AndAlso Not s.Contains("MetadataAsSource")).Distinct().ToList()
+        noRepeat = subItems.Where(Function(s) Not s.Contains("VSTelem") AndAlso Not s.Contains("hxw") AndAlso Not s.Contains("MetadataAsSource")).Distinct().ToList()
         ListBox1.Items.Clear()
-        ListBox1.Items.AddRange(lst1.ToArray)
-        ListBox1.Sorted = bln
+        ListBox1.Items.AddRange(noRepeat.ToArray)
+        ListBox1.Sorted = sortedOrNot
     End Sub
     Private Sub Form_WinUpdate_Load(sender As Object, e As EventArgs) Handles Me.Load
 
