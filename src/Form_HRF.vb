@@ -253,14 +253,14 @@ Public Class Form_HRF
         ' is how a VB True is stored as a number.
         If varToDo(4) = -1 Then
             '=======================================================================================
-            '--- If selected Repair_Recovery_Files.
+            '--- If selected Renewing PageFile.
             '=======================================================================================
             Form_RPF.ShowDialog()
 
         Else
             If varToDo(8) = -1 Then
                 '========================================================================
-                '--- If selected Clean_Slooer_Queue.
+                '--- If selected Print Spooler.
                 '========================================================================
                 Form_PrintSpooler.ShowDialog()
 
@@ -285,7 +285,7 @@ Public Class Form_HRF
                         Else
                             If varToDo(3) = -1 Then
                                 '========================================================================
-                                '--- If selected CHKDSK.
+                                '--- If selected Delete All Temp Data.
                                 '========================================================================
                                 Form_DATOSF.ShowDialog()
                             End If

@@ -7,7 +7,6 @@ Public Class Form_OSChkDsk
     Dim SysMainDirectory As String = Environment.SystemDirectory
     Dim TerminalCommand As String = SysMainDirectory & "\cmd.exe"
     Dim TerminalCommandArguments As String = 0
-    Dim FlushDNSProcess As Integer = 0
     Dim varOption As String = 0
     Dim ChkDskProcess As Integer = -1
     ''' <summary>
