@@ -181,7 +181,7 @@ Public Class Form_DISM
         RichTextBox1_MainTitles("Deployment Image & Servicing Management")
         RichTextBox1_SubTitles("*** DISM with Cleanup Image and Recovery Health ***", "", "")
         ' With /c, cmd.exe exits when dism.exe ends, which raises Exited.
-        StartProcess(SysMainDirectory + "\cmd.exe", "/c " & SysMainDirectory + "\dism.exe /online /cleanup-image /restorehealth")
+        StartProcess(TerminalCommand, "/c " & SysMainDirectory + "\dism.exe /online /cleanup-image /restorehealth")
     End Sub
     Private Sub Form_DISM_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
         ' Only one follow-up runs, and SFC takes priority over DATOSF when both are pending.

@@ -14,7 +14,7 @@ Public Class Form_NCR
         Dim psi As New ProcessStartInfo With {
             .FileName = FileName,
             .Arguments = Arguments,
-            .WorkingDirectory = IO.Path.GetDirectoryName(If(FileName.Equals(SysMainDirectory & "\cmd.exe", StringComparison.OrdinalIgnoreCase), SysMainDirectory, FileName)),
+            .WorkingDirectory = IO.Path.GetDirectoryName(If(FileName.Equals(TerminalCommand, StringComparison.OrdinalIgnoreCase), SysMainDirectory, FileName)),
             .RedirectStandardOutput = True,
             .RedirectStandardError = True,
             .UseShellExecute = False,
@@ -139,7 +139,7 @@ Public Class Form_NCR
         RichTextBox1_SubTitles("*** Flush DNS ***", "", "")
         TerminalCommandArguments = "\" & "ipconfig.exe /flushdns"
         Text = "Network Cache Reset is flushing DNS. Please wait ..."
-        StartProcess(SysMainDirectory & "\cmd.exe", "/c " & SysMainDirectory & "\" & "ipconfig.exe /flushdns")
+        StartProcess(TerminalCommand, "/c " & SysMainDirectory & "\" & "ipconfig.exe /flushdns")
     End Sub
 
     Function FN_FlushDNSProcess()
@@ -160,35 +160,35 @@ Public Class Form_NCR
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** Windows Firewall Reset ***", "", "")
                 Text = "Network Cache Reset is reseting Windows Firewall. Please wait ..."
-                StartProcess(SysMainDirectory & "\cmd.exe", "/c chcp 65001 >nul && netsh.exe advfirewall reset")
+                StartProcess(TerminalCommand, "/c chcp 65001 >nul && netsh.exe advfirewall reset")
 
             Case 3
                 ProgressBar1.Value = 16.666666666666668 * (FlushDNSProcess - 1)
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** Branchcache Reset ***", "", "")
                 Text = "Network Cache Reset is reseting Branchcache. Please wait ..."
-                StartProcess(SysMainDirectory & "\cmd.exe", "/c chcp 65001 >nul && netsh.exe branchcache reset")
+                StartProcess(TerminalCommand, "/c chcp 65001 >nul && netsh.exe branchcache reset")
 
             Case 4
                 ProgressBar1.Value = 16.666666666666668 * (FlushDNSProcess - 1)
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** IPv4 Reset ***", "", "")
                 Text = "Network Cache Reset is reseting IPv4. Please wait ..."
-                StartProcess(SysMainDirectory & "\cmd.exe", "/c chcp 65001 >nul && netsh.exe int ip reset")
+                StartProcess(TerminalCommand, "/c chcp 65001 >nul && netsh.exe int ip reset")
 
             Case 5
                 ProgressBar1.Value = 16.666666666666668 * (FlushDNSProcess - 1)
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** IPv6 Reset ***", "", "")
                 Text = "Network Cache Reset is reseting IPv6. Please wait ..."
-                StartProcess(SysMainDirectory & "\cmd.exe", "/c chcp 65001 >nul && netsh.exe int ipv6 reset")
+                StartProcess(TerminalCommand, "/c chcp 65001 >nul && netsh.exe int ipv6 reset")
 
             Case 6
                 ProgressBar1.Value = 16.666666666666668 * (FlushDNSProcess - 1)
                 lblPercentage.Text = ProgressBar1.Value & "%"
                 RichTextBox1_SubTitles("*** Winsock Reset ***", "", "")
                 Text = "Network Cache Reset is reseting Winsock. Please wait ..."
-                StartProcess(SysMainDirectory & "\cmd.exe", "/c chcp 65001 >nul && netsh.exe winsock reset")
+                StartProcess(TerminalCommand, "/c chcp 65001 >nul && netsh.exe winsock reset")
 
             Case 7
                 Text = "Network Cache Reset its Ready ..."

@@ -229,7 +229,7 @@ Public Class Form_PrintSpooler
 
                 Me.Text = "Spooler is stopping. Please wait ..."
 
-                StartProcess(SysMainDirectory + "\cmd.exe", "/c " + SysMainDirectory + "\net stop spooler")
+                StartProcess(TerminalCommand, "/c " + SysMainDirectory + "\net stop spooler")
 
 
             Case 2
@@ -273,7 +273,7 @@ Public Class Form_PrintSpooler
                 RichTextBox1_SubTitles(vbNewLine + "*** Starting Spooler ***", "", "")
 
                 Me.Text = "Renewing Print Spooler is starting. Please wait ..."
-                StartProcess(SysMainDirectory + "\cmd.exe", "/c " + SysMainDirectory + "\net start spooler")
+                StartProcess(TerminalCommand, "/c " + SysMainDirectory + "\net start spooler")
 
 
             Case 4
