@@ -123,7 +123,6 @@ Public Class Form_DISM
             Console.WriteLine(ex.Message)
             MsgBox(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & varMulti(52, varLanguageNumber), vbCritical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & vbCrLf)
-        Finally
         End Try
 
         ' The output is read from here on, once its handlers are attached, so no line is lost.

@@ -93,7 +93,6 @@ Public Class Form_OSChkDsk
             Console.WriteLine(Ex.Message)
             MsgBox(varMulti(51, varLanguageNumber) & Ex.Message & vbCrLf & varMulti(52, varLanguageNumber), MsgBoxStyle.Critical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & Ex.Message & vbCrLf & vbCrLf)
-        Finally
         End Try
 
         ' The output is read from here on, once its handlers are attached, so no line is lost.

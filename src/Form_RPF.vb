@@ -131,7 +131,6 @@ Public Class Form_RPF
             Console.WriteLine(ex.Message)
             MsgBox(varMulti(51, varLanguageNumber) + ex.Message + Chr(13) + Chr(10) + varMulti(52, varLanguageNumber), MsgBoxStyle.Critical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) + ex.Message + Chr(13) + Chr(10) + Chr(13) + Chr(10))
-        Finally
         End Try
 
         ' The output is read from here on, once its handlers are attached, so no line is lost.

@@ -158,8 +158,6 @@ Public Class Form_SFC
             Console.WriteLine(ex.Message)
             MsgBox(varMulti(51, varLanguageNumber) & ex.Message & vbNewLine & varMulti(52, varLanguageNumber), MsgBoxStyle.Critical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message & vbNewLine & vbNewLine)
-        Finally
-
         End Try
 
         ' The output is read from here on, once its handlers are attached, so no line is lost.

@@ -85,7 +85,6 @@ Public Class Form_WinUpdate
             Console.WriteLine(ex.Message)
             MsgBox(varMulti(51, varLanguageNumber) & ex.Message & vbCrLf & varMulti(52, varLanguageNumber), MsgBoxStyle.Critical, varMulti(40, varLanguageNumber))
             MainForm.RichTextBox1.AppendText(varMulti(51, varLanguageNumber) & ex.Message + vbCrLf & vbCrLf)
-        Finally
         End Try
 
     End Sub
@@ -107,8 +106,8 @@ Public Class Form_WinUpdate
         Dim aNode As TreeNode
         Dim subsubDirs As IO.DirectoryInfo()
         Dim subDir As IO.DirectoryInfo
-        Dim files As [IO].FileInfo()
-        Dim file As [IO].FileInfo
+        Dim files As IO.FileInfo()
+        Dim file As IO.FileInfo
         Dim aFile As TreeNode
         Dim sortedOrNot As Boolean
         Dim subItems, noRepeat As Generic.List(Of String)
